@@ -186,6 +186,7 @@ Public Class Form1
             ' on the UI thread.
             Me.Enabled = False
             Dim iError As Boolean = 0
+            SerialPort1.PortName = Comport                                      'Use the COM-Port chosen in the menu
             iError = Mono1.openConnection(SerialPort1)                          'Open connection to com-port
             iError = Mono1.initialize()                                         'Initialize Monoscan
             ' Only on success are the buttons enabled and ComOpen set; otherwise the form stays in
@@ -197,7 +198,8 @@ Public Class Form1
                 MenuDisconnet.Checked = False
                 StatusConnectionStatus.Text = "CONNECTED"                       'Set Status bar
                 StatusConnectionStatus.ForeColor = Color.Green
-                ' 350 matches the initial value of ActWavelength.
+                ' initialize leaves the device at 350 nm, so the steps start from there.
+                ActWavelength = 350
                 tbWavelength.Text = 350                                         'Default start value
             End If
         Catch e2 As Exception                                                   'Display error message
@@ -277,7 +279,7 @@ Public Class Form1
     'save settings to XML file 
     Public Sub SaveSettings(ByVal settings As MonoScanSettings)
         Dim Serializer As New XmlSerializer(GetType(MonoScanSettings))
-        Dim FS As New FileStream("MonoScanSettings.xml", FileMode.Create, FileAccess.Write, FileShare.Read)
+        Dim FS As New FileStream(Application.StartupPath & "\MonoScanSettings.xml", FileMode.Create, FileAccess.Write, FileShare.Read)
         Try
             Serializer.Serialize(FS, settings)
         Catch ex As Exception

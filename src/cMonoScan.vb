@@ -217,9 +217,7 @@ Public Class cMonoScan
 
     Public Function resetDevice() As Boolean
         If _isOpen = True Then
-
-
-
+            Return initialize()
         Else
             Return False
         End If
@@ -413,9 +411,9 @@ Public Class cMonoScan
         End If
         Dim locIndex As Integer = 0
 
-        ' CLng rounds before the integer division, so 209.6 nm gives index 1 and an offset of -0.4
-        ' nm.
-        locIndex = CLng(Wavelength - 200) \ 10
+        ' Int drops the fraction before the integer division, so 209.6 nm gives index 0 and an
+        ' offset of 9.6 nm.
+        locIndex = Int(Wavelength - 200) \ 10
 
 
 
