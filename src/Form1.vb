@@ -84,13 +84,13 @@ Public Class Form1
                 ' ActWavelength follows the position setPositionNM returns, rounded to one
                 ' decimal, not the requested target, so the next step starts from the reported
                 ' value; 339.96 becomes 340.
-                ActWavelength = Math.Round(iAnswer, 1)
+                If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                 tbWavelength.Text = ActWavelength
                 ' A return value of -1 is treated as a failed move.
                 If iAnswer = -1 Then MsgBox("Error")
             End If
         Catch ex As Exception
-
+            MsgBox("Error")
         End Try
     End Sub
 
@@ -100,12 +100,12 @@ Public Class Form1
             If ComOpen = True And (ActWavelength - 1 >= LowerLimit And ActWavelength - 1 <= UpperLimit) Then
                 Dim iAnswer As Double = -1
                 iAnswer = Mono1.setPositionNM(ActWavelength - 1)
-                ActWavelength = Math.Round(iAnswer, 1)
+                If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                 tbWavelength.Text = ActWavelength
                 If iAnswer = -1 Then MsgBox("Error")
             End If
         Catch ex As Exception
-
+            MsgBox("Error")
         End Try
     End Sub
 
@@ -116,12 +116,12 @@ Public Class Form1
             If ComOpen = True And (ActWavelength + 1 >= LowerLimit And ActWavelength + 1 <= UpperLimit) Then
                 iAnswer = -1
                 iAnswer = Mono1.setPositionNM(ActWavelength + 1)
-                ActWavelength = Math.Round(iAnswer, 1)
+                If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                 tbWavelength.Text = ActWavelength
                 If iAnswer = -1 Then MsgBox("Error")
             End If
         Catch ex As Exception
-
+            MsgBox("Error")
         End Try
     End Sub
 
@@ -131,12 +131,12 @@ Public Class Form1
             Dim iAnswer As Double = -1
             If ComOpen = True And (ActWavelength + 10 >= LowerLimit And ActWavelength + 10 <= UpperLimit) Then
                 iAnswer = Mono1.setPositionNM(ActWavelength + 10)
-                ActWavelength = Math.Round(iAnswer, 1)
+                If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                 tbWavelength.Text = ActWavelength
                 If iAnswer = -1 Then MsgBox("Error")
             End If
         Catch ex As Exception
-
+            MsgBox("Error")
         End Try
     End Sub
 
@@ -148,11 +148,12 @@ Public Class Form1
                 tbWavelength.Text = tbWavelength.Text.Replace(",", ".")
                 ' Typing is only possible while connected, because SwitchEnabledState disables
                 ' tbWavelength otherwise.
-                If IsNumeric(tbWavelength.Text) Then
+                If IsNumeric(tbWavelength.Text) AndAlso Convert.ToDouble(tbWavelength.Text) >= LowerLimit AndAlso Convert.ToDouble(tbWavelength.Text) <= UpperLimit Then
                     iAnswer = -1.0
                     iAnswer = Mono1.setPositionNM(Convert.ToDouble(tbWavelength.Text))
-                    ActWavelength = Math.Round(iAnswer, 1)
+                    If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                     tbWavelength.Text = ActWavelength
+                    If iAnswer = -1 Then MsgBox("Error")
                 Else
                     MsgBox("Check wavelength input")
                 End If
@@ -188,7 +189,7 @@ Public Class Form1
             Dim iError As Boolean = 0
             SerialPort1.PortName = Comport                                      'Use the COM-Port chosen in the menu
             iError = Mono1.openConnection(SerialPort1)                          'Open connection to com-port
-            iError = Mono1.initialize()                                         'Initialize Monoscan
+            If iError = True Then iError = Mono1.initialize()                   'Initialize Monoscan
             ' Only on success are the buttons enabled and ComOpen set; otherwise the form stays in
             ' the not-connected state.
             If iError = True Then
@@ -260,9 +261,9 @@ Public Class Form1
         fos.Close()
 
         'Kompression zurück in den orginalen Datenstrom (Dekompression)
-        Dim gzDS2 As New System.IO.Compression.GZipStream(fis, System.IO.Compression.CompressionMode.Decompress)
+        Dim gzDS2 As New System.IO.Compression.GZipStream(New FileStream(ofd3, FileMode.Open), System.IO.Compression.CompressionMode.Decompress)
 
-        ' Dekompression des Zip-Datestroms in den orginalen Textdatenstrom (fis) mit dem StreamReader
+        ' Dekompression des Zip-Datestroms aus informationen.zip mit dem StreamReader
         Dim sr As New System.IO.StreamReader(gzDS2)
         My.Computer.FileSystem.WriteAllText(My.Computer.FileSystem.CurrentDirectory + "\dekomprimierte.txt", sr.ReadToEnd, False)
         sr.Close()
@@ -272,7 +273,7 @@ Public Class Form1
     Private Sub TextBox1_KeyPress1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         Select Case e.KeyChar
             Case ControlChars.Cr                                ' ControlChars.Cr = (VK_RETURN)
-                Mono1.interpolateIncs(Convert.ToDouble(TextBox1.Text))
+                If IsNumeric(TextBox1.Text) Then Mono1.interpolateIncs(Convert.ToDouble(TextBox1.Text))
         End Select
     End Sub
 
@@ -293,12 +294,13 @@ Public Class Form1
     'Get settings fron XML file
     Public Sub GetSettings(ByRef settings As MonoScanSettings)
         Dim Serializer As New XmlSerializer(GetType(MonoScanSettings))
-        Dim FS As FileStream
+        Dim FS As FileStream = Nothing
         Try
             FS = New FileStream(Application.StartupPath & "\MonoScanSettings.xml", FileMode.Open, FileAccess.Read, FileShare.Read)
             settings = DirectCast(Serializer.Deserialize(FS), MonoScanSettings)
             FS.Close()
         Catch ex As Exception
+            If FS IsNot Nothing Then FS.Close()
             ' Any failure, such as a missing file or unreadable XML, falls back to default
             ' settings, so the first start works without a file.
             settings = New MonoScanSettings                                                 'Default settings

@@ -13,7 +13,7 @@ Module MonoScan
     End Function
 
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_CloseConnection")> _
-    Public Function MONO_CloseConnection(ByVal PortHandle As Long) As Short
+    Public Function MONO_CloseConnection(ByVal PortHandle As Integer) As Short
     End Function
 
     ''' <summary>
@@ -21,14 +21,14 @@ Module MonoScan
     ''' overwrite it.
     ''' </summary>
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_SetWavelength")> _
-    Public Function MONO_SetWavelength(ByVal PortHandle As Long, _
+    Public Function MONO_SetWavelength(ByVal PortHandle As Integer, _
                                        ByVal Node As Short, _
                                        ByVal WavelengthInNm As Double, _
                                        ByRef CalibrationData As Integer) As Short
     End Function
 
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_GetWavelength")> _
-    Public Function MONO_GetWavelength(ByVal PortHandle As Long, _
+    Public Function MONO_GetWavelength(ByVal PortHandle As Integer, _
                                        ByVal Node As Short, _
                                        ByRef CalibrationData As Integer) As Double
     End Function
@@ -44,12 +44,12 @@ Module MonoScan
 
 
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_RunReferenceSequence")> _
-    Public Function MONO_RunReferenceSequence(ByVal PortHandle As Long, _
+    Public Function MONO_RunReferenceSequence(ByVal PortHandle As Integer, _
                                               ByVal Node As Short) As Short
     End Function
 
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_SetPosition")> _
-    Public Function MONO_SetPosition(ByVal PortHandle As Long, _
+    Public Function MONO_SetPosition(ByVal PortHandle As Integer, _
                                      ByVal Node As Short, _
                                      ByVal Position As Long) As Short
     End Function
@@ -58,17 +58,17 @@ Module MonoScan
     ''' Long is 64-bit in Visual Basic, so the position comes back as a 64-bit value.
     ''' </summary>
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_GetPosition")> _
-    Public Function MONO_GetPosition(ByVal PortHandle As Long, _
+    Public Function MONO_GetPosition(ByVal PortHandle As Integer, _
                                      ByVal Node As Short) As Long
     End Function
 
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_HomingRunActive")> _
-    Public Function MONO_HomingRunActive(ByVal PortHandle As Long, _
+    Public Function MONO_HomingRunActive(ByVal PortHandle As Integer, _
                                          ByVal Node As Short) As Short
     End Function
 
     <DllImport("MonoScandrv.dll", EntryPoint:="MONO_PositionReached")> _
-    Public Function MONO_PositionReached(ByVal PortHandle As Long, _
+    Public Function MONO_PositionReached(ByVal PortHandle As Integer, _
                                          ByVal Node As Short) As Short
     End Function
 

@@ -70,13 +70,14 @@ Public Class cMonoScan
     Public Function openConnection(ByRef Com As SerialPort) As Boolean
         _CPort = Com
 
-        ' _isOpen becomes True only when this call opens the port, so a port passed in already
-        ' open leaves every other method returning its not-open value.
+        ' A port passed in already open is used as it is.
         If _CPort.IsOpen Then
+            _isOpen = True
         Else                  'Connection must be opened
             _CPort.Open()
             _isOpen = True
         End If
+        Return _isOpen
     End Function
 
     Public Function closeConnection() As Boolean
@@ -87,6 +88,7 @@ Public Class cMonoScan
 
             _CPort.Close()
             _isOpen = False
+            Return True
 
         End If
 
@@ -108,8 +110,9 @@ Public Class cMonoScan
             initialize = getData(inBuff)
 
             ' This overwrites the getData result, so the function reports only whether the table
-            ' parsed.
+            ' parsed; without a table the device is neither homed nor moved.
             initialize = parseData(inBuff)       'Use Retreived Data from Controller to Parse and Fill Calibration Table
+            If Not initialize Then Return False
 
             _CPort.Write(_Node & "ANSW0" & vbCrLf)  'disable ANSW Responses
             Threading.Thread.Sleep(50)
@@ -166,10 +169,10 @@ Public Class cMonoScan
             ' Before homing, status bit &H100 triggers a relative move of -10000 and bit &H200 a
             ' move of +10000.
             If ((i And &H100) = &H100) Then
-                _CPort.Write(_Node & "LR" & -10000 & vbCrLf & "M" & vbCrLf)
+                _CPort.Write(_Node & "LR" & -10000 & vbCrLf & _Node & "M" & vbCrLf)
             End If
             If ((i And &H200) = &H200) Then
-                _CPort.Write(_Node & "LR" & 10000 & vbCrLf & "M" & vbCrLf)
+                _CPort.Write(_Node & "LR" & 10000 & vbCrLf & _Node & "M" & vbCrLf)
             End If
 
 
@@ -236,7 +239,7 @@ Public Class cMonoScan
         End If
 
         AbsPos = interpolateIncs(Wavelength)
-        _CPort.Write(_Node & "LA" & AbsPos & vbCrLf & "M" & vbCrLf)
+        _CPort.Write(_Node & "LA" & AbsPos & vbCrLf & _Node & "M" & vbCrLf)
 
         Dim stat As Integer = 0
 
@@ -283,7 +286,7 @@ Public Class cMonoScan
 
     Public Function setPositionInc(ByVal AbsPosition As Integer) As Integer
         If _isOpen Then
-            _CPort.Write(_Node & "LA" & AbsPosition & vbCrLf & "M" & vbCrLf)
+            _CPort.Write(_Node & "LA" & AbsPosition & vbCrLf & _Node & "M" & vbCrLf)
 
         Else
             ' 100000 is returned as the not-open value.

@@ -2,7 +2,7 @@
  * loads it as libMonoScandrv.so from the program's folder. It holds the one function the program
  * calls, on File > Exit while connected. The program talks to the device over its own serial
  * port, which it closes itself, so there is nothing here to close. */
-short MONO_CloseConnection(long long PortHandle)
+short MONO_CloseConnection(int PortHandle)
 {
     (void)PortHandle;
     return 0; /* success */

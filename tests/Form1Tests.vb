@@ -51,6 +51,26 @@ Public Class Form1Tests
         Raise(Form.tbWavelength, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
     End Sub
 
+    ' Runs Action and answers the message box it shows with OK, as the user does; tells whether one
+    ' was shown.
+    Private Shared Function MessageShown(ByVal Action As Action) As Boolean
+        Dim Shown As Boolean = False
+        Using Answer As New Timer With {.Interval = 200}
+            AddHandler Answer.Tick, Sub()
+                                        For Each Open As Form In Application.OpenForms
+                                            If Open.Modal Then
+                                                Shown = True
+                                                Open.Close()
+                                                Exit For
+                                            End If
+                                        Next
+                                    End Sub
+            Answer.Start()
+            Action()
+        End Using
+        Return Shown
+    End Function
+
     Private Shared Sub AssertConnected(ByVal Form As Form1, ByVal Connected As Boolean)
         Assert.Equal(If(Connected, "CONNECTED", "NOT CONNECTED"), Form.StatusConnectionStatus.Text)
         For Each Control As Control In {Form.bt10nmshorter, Form.bt1nmshorter, Form.bt1nmlonger, Form.bt10nmlonger, Form.tbWavelength}
@@ -136,6 +156,18 @@ Public Class Form1Tests
         Dim Form As Form1 = Connect()
         Type(Form, "512,3")
         Assert.Equal("512.3", Form.tbWavelength.Text)
+
+        ' Outside 219.5..900.5 the wavelength is refused and the device stays where it is.
+        Assert.True(MessageShown(Sub() Type(Form, "150")))
+        Form.bt1nmlonger.PerformClick()
+        Assert.Equal("513.3", Form.tbWavelength.Text)
+    End Sub
+
+    <Fact>
+    Public Sub EnterWithNoNumberInTheSecondBoxIsIgnored()
+        Dim Form As Form1 = Start()
+        Form.TextBox1.Text = ""
+        Raise(Form.TextBox1, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
     End Sub
 
     <Fact>

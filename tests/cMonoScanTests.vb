@@ -15,8 +15,15 @@ Public Class cMonoScanTests
     End Sub
 
     Private Sub Connect()
-        Mono1.openConnection(Port)
+        Assert.True(Mono1.openConnection(Port))
         Assert.True(Mono1.initialize())
+    End Sub
+
+    <Fact>
+    Public Sub APortAlreadyOpenIsUsed()
+        Port.Open()
+        Connect()
+        Assert.Equal(350.0, Math.Round(Mono1.getPositionNM(), 1))
     End Sub
 
     <Fact>

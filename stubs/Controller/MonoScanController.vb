@@ -2,8 +2,8 @@
 ''' Stand-in for the MonoScan-2000 controller, which these machines lack. It plays the device on
 ''' node 0: it reads the commands on standard input and writes the replies on standard output, so
 ''' that socat can put it behind a pseudo-terminal that the program opens as its COM port.
-''' Every command ends with CR LF and starts with the node number, except the "M" that follows LA
-''' or LR. OST, GV, POS and GPROGSEQ answer; the rest answer nothing.
+''' Every command ends with CR LF and starts with the node number; OST, GV, POS and GPROGSEQ
+''' answer, the rest answer nothing.
 ''' </summary>
 Module MonoScanController
     Const SerialNumber As String = "2000117"
@@ -53,7 +53,7 @@ Module MonoScanController
             End While
             Dim Node As String = Line.Substring(0, Digits)
             Dim Command As String = Line.Substring(Digits)
-            If Node = "0" Or (Node = "" And Command = "M") Then
+            If Node = "0" Then
                 Select Case True
                     Case Command = "OST"
                         Answer(If(Homing And Moving(), "1", "0"))      'bit 0: reference run active
