@@ -72,12 +72,11 @@ Public Class cMonoScan
 
         ' A port passed in already open is used as it is.
         If _CPort.IsOpen Then
-            _isOpen = True
         Else                  'Connection must be opened
             _CPort.Open()
-            _isOpen = True
         End If
-        Return _isOpen
+        _isOpen = True
+        Return True
     End Function
 
     Public Function closeConnection() As Boolean
