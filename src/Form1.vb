@@ -66,7 +66,7 @@ Public Class Form1
     End Sub
 
     'Toggle AlwaysOnTop-Mode
-    Private Sub AlwaysOnTopToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuAlwaysOnTop.Click
+    Private Sub MenuAlwaysOnTop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuAlwaysOnTop.Click
         ' The window state and the menu check are toggled separately; they stay in step because
         ' Form1_Load sets both from the same setting.
         Me.TopMost = Not (Me.TopMost)
@@ -79,8 +79,7 @@ Public Class Form1
             ' The target, not the current value, must lie within LowerLimit..UpperLimit
             ' (219.5..900.5). At 225 the step to 215 is refused without a message.
             If ComOpen = True And (ActWavelength - 10 >= LowerLimit And ActWavelength - 10 <= UpperLimit) Then
-                Dim iAnswer As Double = -1
-                iAnswer = Mono1.setPositionNM(ActWavelength - 10)
+                Dim iAnswer As Double = Mono1.setPositionNM(ActWavelength - 10)
                 ' ActWavelength follows the position setPositionNM returns, rounded to one
                 ' decimal, not the requested target, so the next step starts from the reported
                 ' value; 339.96 becomes 340.
@@ -98,8 +97,7 @@ Public Class Form1
     Private Sub bt1nmshorter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt1nmshorter.Click
         Try
             If ComOpen = True And (ActWavelength - 1 >= LowerLimit And ActWavelength - 1 <= UpperLimit) Then
-                Dim iAnswer As Double = -1
-                iAnswer = Mono1.setPositionNM(ActWavelength - 1)
+                Dim iAnswer As Double = Mono1.setPositionNM(ActWavelength - 1)
                 If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                 tbWavelength.Text = ActWavelength
                 If iAnswer = -1 Then MsgBox("Error")
@@ -114,7 +112,6 @@ Public Class Form1
         Try
             Dim iAnswer As Double
             If ComOpen = True And (ActWavelength + 1 >= LowerLimit And ActWavelength + 1 <= UpperLimit) Then
-                iAnswer = -1
                 iAnswer = Mono1.setPositionNM(ActWavelength + 1)
                 If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                 tbWavelength.Text = ActWavelength
@@ -141,7 +138,7 @@ Public Class Form1
     End Sub
 
     'Set wavelength - Textbox
-    Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbWavelength.KeyPress
+    Private Sub tbWavelength_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbWavelength.KeyPress
         Dim iAnswer As Double
         Select Case e.KeyChar
             Case ControlChars.Cr                                ' ControlChars.Cr = (VK_RETURN)
@@ -149,7 +146,6 @@ Public Class Form1
                 ' Typing is only possible while connected, because SwitchEnabledState disables
                 ' tbWavelength otherwise.
                 If IsNumeric(tbWavelength.Text) AndAlso Convert.ToDouble(tbWavelength.Text) >= LowerLimit AndAlso Convert.ToDouble(tbWavelength.Text) <= UpperLimit Then
-                    iAnswer = -1.0
                     iAnswer = Mono1.setPositionNM(Convert.ToDouble(tbWavelength.Text))
                     If iAnswer <> -1 Then ActWavelength = Math.Round(iAnswer, 1)
                     tbWavelength.Text = ActWavelength
@@ -186,13 +182,13 @@ Public Class Form1
             ' The form is disabled so no clicks are taken while openConnection and initialize run
             ' on the UI thread.
             Me.Enabled = False
-            Dim iError As Boolean = 0
+            Dim isConnected As Boolean = False
             SerialPort1.PortName = Comport                                      'Use the COM-Port chosen in the menu
-            iError = Mono1.openConnection(SerialPort1)                          'Open connection to com-port
-            If iError = True Then iError = Mono1.initialize()                   'Initialize Monoscan
+            isConnected = Mono1.openConnection(SerialPort1)                     'Open connection to com-port
+            If isConnected = True Then isConnected = Mono1.initialize()         'Initialize Monoscan
             ' Only on success are the buttons enabled and ComOpen set; otherwise the form stays in
             ' the not-connected state.
-            If iError = True Then
+            If isConnected = True Then
                 SwitchEnabledState(True)                                        'Enable buttons
                 ComOpen = True
                 MenuConnect.Checked = True                                      'Set Menu items accordingly
@@ -239,19 +235,19 @@ Public Class Form1
     End Sub
 
     Private Sub compression()
-        Dim ofd As String = My.Computer.FileSystem.CurrentDirectory + "\informationen.txt"
-        Dim fis As New FileStream(ofd, FileMode.Open)
-        Dim orgdata1(fis.Length - 1) As Byte
-        fis.Read(orgdata1, 0, orgdata1.Length)
+        Dim textFile As String = My.Computer.FileSystem.CurrentDirectory + "\informationen.txt"
+        Dim fis As New FileStream(textFile, FileMode.Open)
+        Dim orgData(fis.Length - 1) As Byte
+        fis.Read(orgData, 0, orgData.Length)
         fis.Close()
 
         ' Speicherort der Komprimierung
-        Dim ofd3 As String = My.Computer.FileSystem.CurrentDirectory + "\informationen.zip"
-        Dim fos As New FileStream(ofd3, FileMode.Create)
+        Dim zipFile As String = My.Computer.FileSystem.CurrentDirectory + "\informationen.zip"
+        Dim fos As New FileStream(zipFile, FileMode.Create)
 
         ' Zip-Date erstellen 
         Dim gzDS1 As New System.IO.Compression.GZipStream(fos, System.IO.Compression.CompressionMode.Compress)
-        gzDS1.Write(orgdata1, 0, orgdata1.Length)
+        gzDS1.Write(orgData, 0, orgData.Length)
 
         ' Kompression beenden und Daten schreiben
         gzDS1.Flush()
@@ -261,7 +257,7 @@ Public Class Form1
         fos.Close()
 
         'Kompression zurück in den orginalen Datenstrom (Dekompression)
-        Dim gzDS2 As New System.IO.Compression.GZipStream(New FileStream(ofd3, FileMode.Open), System.IO.Compression.CompressionMode.Decompress)
+        Dim gzDS2 As New System.IO.Compression.GZipStream(New FileStream(zipFile, FileMode.Open), System.IO.Compression.CompressionMode.Decompress)
 
         ' Dekompression des Zip-Datestroms aus informationen.zip mit dem StreamReader
         Dim sr As New System.IO.StreamReader(gzDS2)
@@ -270,7 +266,7 @@ Public Class Form1
         fis.Close()
     End Sub
 
-    Private Sub TextBox1_KeyPress1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
+    Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         Select Case e.KeyChar
             Case ControlChars.Cr                                ' ControlChars.Cr = (VK_RETURN)
                 If IsNumeric(TextBox1.Text) Then Mono1.interpolateIncs(Convert.ToDouble(TextBox1.Text))
