@@ -94,7 +94,7 @@ Public Class cMonoScan
     End Function
 
     Public Function initialize() As Boolean
-        Dim i As Integer
+        Dim status As Integer
         Dim inBuff As String
         initialize = False
         If _isOpen Then
@@ -118,7 +118,7 @@ Public Class cMonoScan
             _CPort.Write(_Node & "V0" & vbCrLf)
             Threading.Thread.Sleep(50)
 
-            Dim These As Boolean = True
+            Dim busy As Boolean = True
 
 
             Dim resp As String = ""
@@ -137,11 +137,11 @@ Public Class cMonoScan
 
                 If ((respVal And MCState.ReferenceActice) = MCState.ReferenceActice) Or ((respVal And &H2) = &H2) Then
 
-                    These = True
+                    busy = True
 
                 Else
 
-                    These = False
+                    busy = False
 
                     Exit Do
 
@@ -149,28 +149,26 @@ Public Class cMonoScan
 
                 If ((respVal And &H100) = &H100) Then
 
-                    These = False
+                    busy = False
 
                 End If
 
-            Loop Until These = False
+            Loop Until busy = False
 
-
-            i = 0
 
 
             _CPort.Write(_Node & "OST" & vbCrLf)
             Threading.Thread.Sleep(50)
-            i = Convert.ToInt32(_CPort.ReadLine)
+            status = Convert.ToInt32(_CPort.ReadLine)
 
             _CPort.Write(_Node & "V0" & vbCrLf)
             Threading.Thread.Sleep(100)
             ' Before homing, status bit &H100 triggers a relative move of -10000 and bit &H200 a
             ' move of +10000.
-            If ((i And &H100) = &H100) Then
+            If ((status And &H100) = &H100) Then
                 _CPort.Write(_Node & "LR" & -10000 & vbCrLf & _Node & "M" & vbCrLf)
             End If
-            If ((i And &H200) = &H200) Then
+            If ((status And &H200) = &H200) Then
                 _CPort.Write(_Node & "LR" & 10000 & vbCrLf & _Node & "M" & vbCrLf)
             End If
 
@@ -190,11 +188,11 @@ Public Class cMonoScan
 
                 If ((respVal And MCState.ReferenceActice) = MCState.ReferenceActice) Or ((respVal And &H2) = &H2) Then
 
-                    These = True
+                    busy = True
 
                 Else
 
-                    These = False
+                    busy = False
 
                     Exit Do
 
@@ -202,12 +200,12 @@ Public Class cMonoScan
 
                 If ((respVal And &H100) = &H100) Then
 
-                    These = False
+                    busy = False
 
                 End If
 
 
-            Loop Until These = False
+            Loop Until busy = False
 
         End If
         ' Runs even when the port is not open; setPositionNM then returns -1 without sending
@@ -261,11 +259,8 @@ Public Class cMonoScan
 
         AbsPos = Convert.ToInt32(_CPort.ReadLine)
 
-        Dim newNMPos As Double = 0
         ' Returns the wavelength actually reached, read back from POS, not the requested one.
-        newNMPos = interpolateNM(AbsPos)
-
-        Return newNMPos
+        Return interpolateNM(AbsPos)
     End Function
 
 
@@ -273,14 +268,12 @@ Public Class cMonoScan
         If Not _isOpen Then Return -1
 
         Dim newAbsPos As Integer = 0
-        Dim newNMPos As Double = 0
         _CPort.Write(_Node & "POS" & vbCrLf)
         Threading.Thread.Sleep(50)
 
         newAbsPos = Convert.ToInt32(_CPort.ReadLine)
 
-        newNMPos = interpolateNM(newAbsPos)
-        Return newNMPos
+        Return interpolateNM(newAbsPos)
     End Function
 
     Public Function setPositionInc(ByVal AbsPosition As Integer) As Integer
@@ -343,9 +336,7 @@ Public Class cMonoScan
         ' Waits a fixed 2000 ms, then takes whatever has arrived; a reply that is still arriving
         ' ends up as too few lines for parseData.
         Threading.Thread.Sleep(2000)
-        Dim tempStr As String
-        tempStr = _CPort.ReadExisting()
-        Program = tempStr
+        Program = _CPort.ReadExisting()
         Return True
 
     End Function
@@ -389,13 +380,10 @@ Public Class cMonoScan
             incPn = 10 / incBetw                                          'Determine nm per Increment
         End If
 
-        Dim nextNMPos As Integer = 200 + ((locIndex) * 10)                'Absolute Nanometer Position of last Recorded Calibration Point (locIndex)
-        Dim newNMPos As Double = -1
+        Dim lastNMPos As Integer = 200 + ((locIndex) * 10)                'Absolute Nanometer Position of last Recorded Calibration Point (locIndex)
         Dim incOff As Integer = 0
         incOff = Pos - _CalibrationData(locIndex)                          'Determine the Offset from Last Recorded Calibration Point
-        newNMPos = nextNMPos + (incOff * incPn)
-
-        Return newNMPos
+        Return lastNMPos + (incOff * incPn)
 
 
     End Function
