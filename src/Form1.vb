@@ -166,8 +166,7 @@ Public Class Form1
     'Connect to Monoscan
     Private Sub MenuConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuConnect.Click
         Dim FormConnecting As New Form2()
-        ' This centres the splash over the main window: Left 100, Width 256 and splash Width 200
-        ' give 100 + 128 - 100 = 128. Top is shifted 10 pixels lower.
+        ' This centres the splash over the main window; Top is shifted 10 pixels lower.
         FormConnecting.Left = Me.Left + Me.Width / 2 - FormConnecting.Width / 2        'Display splash screen
         FormConnecting.Top = Me.Top + Me.Height / 2 - FormConnecting.Height / 2 + 10
         ' The splash must be top-most too, or it would open behind a top-most main window.
